@@ -9,9 +9,11 @@ Imports Mono.Data.Sqlite
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Module Harness
+    ' Known file versions: this test assembly is 2.0.0.0, the program 1.0.0.0.
+    Public ReadOnly Newer As String = GetType(Harness).Assembly.Location
+    Public ReadOnly Older As String = GetType(frUpdate).Assembly.Location
     Public ReadOnly DataFolder As String = fnTempFolder()
-    Public ReadOnly Port As Integer = fnFreePort()
-    Private ReadOnly Server As Threading.Thread = fnStartServer()
+    Public ReadOnly Port As Integer = fnStartServer()
 
     Public Function fnTempFolder() As String
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "UpdateDocPoint.Tests", Guid.NewGuid().ToString("N"))).FullName
@@ -24,10 +26,12 @@ Module Harness
         probe.Stop()
     End Function
 
-    Private Function fnStartServer() As Threading.Thread
-        fnStartServer = New Threading.Thread(Sub() SqlServer.Main({Port.ToString(), DataFolder}))
-        fnStartServer.IsBackground = True
-        fnStartServer.Start()
+    Private Function fnStartServer() As Integer
+        Dim port As Integer = fnFreePort()
+        Dim server As New Threading.Thread(Sub() SqlServer.Main({port.ToString(), DataFolder}))
+        server.IsBackground = True
+        server.Start()
+        Return port
     End Function
 
     ''' <summary>

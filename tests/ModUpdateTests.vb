@@ -1,9 +1,6 @@
 Imports System.IO
 
 Public Class ModUpdateTests
-    ' Known file versions: this test assembly is 2.0.0.0, the program 1.0.0.0.
-    Private ReadOnly Newer As String = GetType(ModUpdateTests).Assembly.Location
-    Private ReadOnly Older As String = GetType(frUpdate).Assembly.Location
 
     <Fact>
     Public Sub CopyDirectory_CopiesByFileVersion()

@@ -2,9 +2,6 @@ Imports System.IO
 Imports System.Windows.Forms
 
 Public Class UpdateWindowTests
-    ' Known file versions: this test assembly is 2.0.0.0, the program 1.0.0.0.
-    Private ReadOnly Newer As String = GetType(UpdateWindowTests).Assembly.Location
-    Private ReadOnly Older As String = GetType(frUpdate).Assembly.Location
     Private ReadOnly Folders() As String = {"Connectors", "Help", "OCR", ""}
     Private ReadOnly Lib1 As String = fnTempFolder()
     Private ReadOnly Update As String = Path.Combine(Lib1, "$Update")
