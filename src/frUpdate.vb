@@ -16,7 +16,10 @@ Public Class frUpdate
             If fnCheckConnection(connStr) = True Then
                 lblConnectionString.Text = fnServerName()
 
-                SourcePath = IO.Path.Combine(fnLookup("DocumentPath", "DocLib", "LibCode='lib1'"), "$Update")
+                ' A failed lookup has shown its error and gives "NA", which is no server folder.
+                SourcePath = fnLookup("DocumentPath", "DocLib", "LibCode='lib1'")
+                If SourcePath = "NA" Then Exit Sub
+                SourcePath = IO.Path.Combine(SourcePath, "$Update")
                 SourceFullPath = IO.Path.Combine(SourcePath, "DocPoint 14.exe")
 
                 ' If the registry value is absent, "NA" is returned; no file is found there, so
