@@ -153,7 +153,6 @@ Module modUpdate
     ''' True only when F1 is strictly newer. Equal times give False.
     ''' </summary>
     Public Function fnCompareLastModifieDate(ByVal F1 As String, ByVal F2 As String) As Boolean
-        Dim Frtn As Boolean = True
         If IO.File.GetLastWriteTime(F1) > IO.File.GetLastWriteTime(F2) Then
             Return True
         ElseIf IO.File.GetLastWriteTime(F1) < IO.File.GetLastWriteTime(F2) Then
@@ -161,6 +160,6 @@ Module modUpdate
         ElseIf IO.File.GetLastWriteTime(F1) = IO.File.GetLastWriteTime(F2) Then
             Return False
         End If
-        Return (Frtn)
+        Return True
     End Function
 End Module
